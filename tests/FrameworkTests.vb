@@ -1,5 +1,3 @@
-Imports System.IO
-
 Public Class FrameworkTests
     ' Each test has a fresh stand-in Windows folder.
     Private ReadOnly sWinDir As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
