@@ -4,6 +4,12 @@
 Module Driver
     Sub Main(ByVal args() As String)
         Select Case args(0)
+            Case "close"
+                Using form As New welmelio_installer
+                    form.Show()
+                    form.welmelio_cancel.PerformClick()
+                End Using
+                Console.WriteLine("the program went on")
             Case "tables"
                 CreatePipDBTables()
             Case "install"

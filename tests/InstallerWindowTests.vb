@@ -8,4 +8,9 @@ Public Class InstallerWindowTests
             Assert.Equal(CInt((screen.Width - form.Width) / 2), form.Left)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CloseEndsTheProgram()
+        Assert.DoesNotContain("the program went on", RunJob("close"))
+    End Sub
 End Class
