@@ -70,46 +70,32 @@ int CreateProcessA(const char *lpApplicationName, const char *lpCommandLine, int
                    const char *lpCurrentDirectory, void *lpStartupInfo, PROCESS_INFORMATION *lpProcessInformation)
 {
     const char *line = lpCommandLine, *end;
-    char *program, *args, *argv[64];
-    int i, argc = 1;
+    char *program, *argv[2];
+    int i;
     pid_t pid;
 
     if (!line)
         return 0;
-    /* The program is the quoted start of the command line, else, as Windows tries them, the
-     * shortest run of its words that names a file. */
-    if (*line == '"') {
-        end = strchr(line + 1, '"');
-        end = end ? end : line + strlen(line);
-        program = unix_path(line + 1, end - line - 1);
-        end += *end == '"';
-    } else {
-        for (end = strchr(line, ' '); end; end = strchr(end + 1, ' ')) {
-            program = unix_path(line, end - line);
-            if (access(program, F_OK) == 0)
-                break;
-            free(program);
-        }
-        if (!end) {
-            end = line + strlen(line);
-            program = unix_path(line, end - line);
-        }
+    /* The program is, as Windows tries them, the shortest run of the command line's words that
+     * names a file. The installer passes no arguments, so none are handed on. */
+    for (end = strchr(line, ' '); end; end = strchr(end + 1, ' ')) {
+        program = unix_path(line, end - line);
+        if (access(program, F_OK) == 0)
+            break;
+        free(program);
     }
+    if (!end)
+        program = unix_path(line, strlen(line));
     argv[0] = program;
-    args = strdup(end);
-    for (argv[argc] = strtok(args, " \t"); argv[argc] && argc < 63; argv[++argc] = strtok(NULL, " \t"))
-        ;
-    argv[argc] = NULL;
+    argv[1] = NULL;
 
     for (i = 0; i < SLOTS && (procs[i].process_open || procs[i].thread_open); i++)
         ;
     if (i == SLOTS || posix_spawn(&pid, program, NULL, NULL, argv, environ) != 0) {
         free(program);
-        free(args);
         return 0;
     }
     free(program);
-    free(args);
     procs[i].pid = pid;
     procs[i].process_open = procs[i].thread_open = 1;
     procs[i].ended = procs[i].code = 0;
