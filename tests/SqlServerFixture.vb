@@ -1,12 +1,12 @@
-' Serves the SQLEXPRESS instance through the program's copy of its stand-in, as the Install job
-' starts it, for the tests of a class; ends it after them.
+' Serves the SQLEXPRESS instance through the service of the program's copy of its stand-in, for the
+' tests of a class; ends it after them.
 Public Class SqlServerFixture
     Implements IDisposable
 
     Private ReadOnly server As Process
 
     Public Sub New()
-        server = Process.Start(New ProcessStartInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DatabaseInstall", "SilentExpressInstall.exe")) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        server = Process.Start(New ProcessStartInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DatabaseInstall", "SilentExpressInstall.exe"), "/service") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         ' Its first line says that it serves the instance, or that the instance is served already.
         server.StandardOutput.ReadLine()
     End Sub
