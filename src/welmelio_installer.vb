@@ -30,9 +30,8 @@ Friend Class welmelio_installer
 		
 		If welmelio_sqlserver_chk.CheckState = System.Windows.Forms.CheckState.Checked Then
 			welmelio_show_status(lblsqlserver)
-			' Process.Start returns without waiting for the server install to finish. Only the
-			' Yes/No prompt below holds back the database steps.
-			Process.Start(My.Application.Info.DirectoryPath & "\DatabaseInstall\SilentExpressInstall.exe")
+			' Waits for the server install to finish, so the prompt below comes once it has.
+			Process.Start(My.Application.Info.DirectoryPath & "\DatabaseInstall\SilentExpressInstall.exe").WaitForExit()
 			If MsgBox("SQL Server has been installed Successfully" & vbNewLine & "Please Click YES To continue with installation", vbYesNo, ".Net Framework") = MsgBoxResult.No Then
 				Exit Sub
 			Else

@@ -13,7 +13,7 @@ Public Class DatabaseTests
         Environment.SetEnvironmentVariable("WINDIR", winDir)
         Dim output As String = RunJob("install")
         Assert.Contains("Cash Tracker setup ran", output)
-        For Each label As String In {"lblframework", "welmelio_server", "welmelio_admin", "Initial_Database", "welmelio_converter"}
+        For Each label As String In {"lblframework", "lblsqlserver", "welmelio_server", "welmelio_admin", "Initial_Database", "welmelio_converter"}
             Assert.Contains(label & " Lime False", output)
         Next
         Assert.True(Directory.Exists(Path.Combine(winDir, "Microsoft.NET", "Framework", "v4.0.30319")))

@@ -13,10 +13,18 @@ Module Driver
             Case "tables"
                 CreatePipDBTables()
             Case "install"
-                ' No step asks a question: the test made the .NET 2.0 folder and serves the instance.
+                ' The test made the .NET 2.0 folder, so the one question, once the database server's
+                ' install has ended, is whether to go on: it is answered Yes.
                 Using form As New welmelio_installer
                     form.Show()
-                    form.welmelio_sqlserver_chk.CheckState = CheckState.Unchecked
+                    Dim answer As New Timer With {.Interval = 1}
+                    AddHandler answer.Tick, Sub()
+                                                Dim question As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f IsNot form)
+                                                If question Is Nothing Then Return
+                                                answer.Stop()
+                                                question.DialogResult = DialogResult.Yes
+                                            End Sub
+                    answer.Start()
                     form.welmelio_install.PerformClick()
                     For Each label As Label In {form.lblframework, form.lblsqlserver, form.welmelio_server, form.welmelio_admin, form.Initial_Database, form.welmelio_converter}
                         Console.WriteLine("{0} {1} {2}", label.Name, label.ForeColor.Name, label.Font.Bold)
