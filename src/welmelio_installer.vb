@@ -25,8 +25,10 @@ Friend Class welmelio_installer
 			welmelio_show_status(lblframework, False)
 		End If
 		
-		' Runs on every install, whatever the net4 checkbox holds.
-		ExecCmd(My.Application.Info.DirectoryPath & "\Support\Framework\dotNetFx40_Full_x86_x64.exe")
+		' Runs when its checkbox is checked and the framework 4 folder is missing.
+		If net4.CheckState = System.Windows.Forms.CheckState.Checked AndAlso Not IsFramework4Existing Then
+			ExecCmd(My.Application.Info.DirectoryPath & "\Support\Framework\dotNetFx40_Full_x86_x64.exe")
+		End If
 		
 		If welmelio_sqlserver_chk.CheckState = System.Windows.Forms.CheckState.Checked Then
 			welmelio_show_status(lblsqlserver)
