@@ -263,18 +263,17 @@ Friend Module database
 
             End Try
             Call ExecuteSQL(sConnectionString, sSQLText)
-        Catch ex As SqlClient.SqlException
+        Catch ex As ApplicationException
 
         End Try
-        sSQLText = String.Format("RESTORE DATABASE [({0}] FROM PIPTBackup WITH REPLACE;", torvovan.general.iInstance)
+        sSQLText = String.Format("RESTORE DATABASE [{0}] FROM PIPTBackup WITH REPLACE;", torvovan.general.APPDB)
 
 
         '6.8.- (restore data)
 
         Dim j As Integer = 0
-        ' And evaluates both sides, so ExecuteRestore runs once more when j reaches 5. That makes
-        ' six attempts at most, and j ends at 5 after the last one whatever it returned.
-        While Not ExecuteRestore(sConnectionString, sSQLText) And j < 5
+        ' Five attempts at most: j reaches 5 only when all five failed.
+        While j < 5 AndAlso Not ExecuteRestore(sConnectionString, sSQLText)
             j = j + 1
         End While
 
