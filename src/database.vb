@@ -345,23 +345,24 @@ Friend Module database
         ' The literal holds no {0}, so the instance number never changes the database name.
         sConnString = BuildConnectionString(torvovan.general.sInstanceName, "CASHTRACKERTITHEACCOUNTS".Replace("{0}", torvovan.general.iInstance.ToString), String.Empty, SecurityMode.smWindowsIntegrated)
 
-        Dim SR As System.IO.StreamReader = System.IO.File.OpenText(sFile)
+        ' Using closes the file also when a batch fails and ExecuteSQL throws.
+        Using SR As System.IO.StreamReader = System.IO.File.OpenText(sFile)
 
-        sTemp = SR.ReadLine
-        While Not sTemp Is Nothing
-            ' GO is a client-side batch separator, not T-SQL, so each block before a line that
-            ' trims to exactly "GO" is sent on its own. Text after the last GO is never run. Two
-            ' GO lines in a row send empty text, which ExecuteNonQuery rejects.
-            If sTemp.Trim().Equals("GO") Then
-                sSQString.Replace(ControlChars.NewLine, String.Empty)
-                ExecuteSQL(sConnString, sSQString)
-                sSQString = ""
-            Else
-                sSQString = sSQString & ControlChars.NewLine & sTemp
-            End If
             sTemp = SR.ReadLine
-        End While
-        SR.Close()
+            While Not sTemp Is Nothing
+                ' GO is a client-side batch separator, not T-SQL, so each block before a line that
+                ' trims to exactly "GO" is sent on its own. Text after the last GO is never run. Two
+                ' GO lines in a row send empty text, which ExecuteNonQuery rejects.
+                If sTemp.Trim().Equals("GO") Then
+                    sSQString.Replace(ControlChars.NewLine, String.Empty)
+                    ExecuteSQL(sConnString, sSQString)
+                    sSQString = ""
+                Else
+                    sSQString = sSQString & ControlChars.NewLine & sTemp
+                End If
+                sTemp = SR.ReadLine
+            End While
+        End Using
     End Sub
 
     ''' <summary>
