@@ -923,9 +923,9 @@ Friend Module database
                             lFarmId = CType(odrReader("BLO_BlockFarmId"), Long)
                             odrReader.Close()
 
-                            ' This fallback reads PIPT_GroupDetails without the GRP_Deleted filter
-                            ' used in the direct lookup. Only the first matching row is used.
-                            sSQLText = "SELECT * FROM PIPT_GroupDetails WHERE GRD_FarmId = " & lFarmId.ToString
+                            ' Like the direct lookup, the fallbacks skip deleted groups. Only the
+                            ' first matching row is used.
+                            sSQLText = "SELECT GRD_GroupId FROM PIPT_Groups INNER JOIN PIPT_GroupDetails ON GRP_GroupId = dbo.PIPT_GroupDetails.GRD_GroupId WHERE GRD_FarmId = " & lFarmId.ToString & " AND GRP_Deleted IS NULL"
                             With ocmMyOleDBCommand
                                 .CommandType = CommandType.Text
                                 .CommandText = sSQLText
@@ -948,7 +948,7 @@ Friend Module database
                                     lZoneId = CType(odrReader("FAR_FarmZoneId"), Long)
                                     odrReader.Close()
 
-                                    sSQLText = "SELECT * FROM PIPT_GroupDetails WHERE GRD_ZoneId = " & lZoneId.ToString
+                                    sSQLText = "SELECT GRD_GroupId FROM PIPT_Groups INNER JOIN PIPT_GroupDetails ON GRP_GroupId = dbo.PIPT_GroupDetails.GRD_GroupId WHERE GRD_ZoneId = " & lZoneId.ToString & " AND GRP_Deleted IS NULL"
                                     With ocmMyOleDBCommand
                                         .CommandType = CommandType.Text
                                         .CommandText = sSQLText
@@ -968,7 +968,7 @@ Friend Module database
                                 lZoneId = CType(odrReader("BLO_BlockZoneId"), Long)
                                 odrReader.Close()
 
-                                sSQLText = "SELECT * FROM PIPT_GroupDetails WHERE GRD_ZoneId = " & lZoneId.ToString
+                                sSQLText = "SELECT GRD_GroupId FROM PIPT_Groups INNER JOIN PIPT_GroupDetails ON GRP_GroupId = dbo.PIPT_GroupDetails.GRD_GroupId WHERE GRD_ZoneId = " & lZoneId.ToString & " AND GRP_Deleted IS NULL"
                                 With ocmMyOleDBCommand
                                     .CommandType = CommandType.Text
                                     .CommandText = sSQLText
@@ -1015,7 +1015,7 @@ Friend Module database
                             lZoneId = CType(odrReader("FAR_FarmZoneId"), Long)
                             odrReader.Close()
 
-                            sSQLText = "SELECT * FROM PIPT_GroupDetails WHERE GRD_ZoneId = " & lZoneId.ToString
+                            sSQLText = "SELECT GRD_GroupId FROM PIPT_Groups INNER JOIN PIPT_GroupDetails ON GRP_GroupId = dbo.PIPT_GroupDetails.GRD_GroupId WHERE GRD_ZoneId = " & lZoneId.ToString & " AND GRP_Deleted IS NULL"
                             With ocmMyOleDBCommand
                                 .CommandType = CommandType.Text
                                 .CommandText = sSQLText
