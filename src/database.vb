@@ -188,6 +188,8 @@ Friend Module database
             Throw New ApplicationException(String.Format("Une erreur WIN32 est apparue pendant le démarrage de l'instance MSDE {0}. Application arrétée.", MSDEINSTANCENAME), ex)
         Catch ex As System.Exception
             Throw New ApplicationException("Erreur inconnue dans le module ValidateService")
+        Finally
+            scServer.Dispose()
         End Try
         Return True
     End Function
@@ -233,6 +235,8 @@ Friend Module database
             Throw New ApplicationException(String.Format("Une erreur WIN32 est apparue pendant le démarrage de l'instance MSDE {0}. Application arrétée.", MSDEINSTANCENAME), ex)
         Catch ex As System.Exception
             Throw New ApplicationException("Erreur inconnue dans le module ValidateService")
+        Finally
+            scServer.Dispose()
         End Try
         Return True
     End Function
