@@ -1,21 +1,18 @@
 /*
  * Stand-in for the Windows DLLs kernel32 and shlwapi, which are not to be had here. The build
  * makes libkernel32.so and libshlwapi.so of it beside torvovan.exe, where Mono finds them for
- * Lib "kernel32" and Lib "shlwapi.dll". Only the functions that welmelio_module declares, with
- * its signatures, working on this machine's files: a backslash in a path is a folder separator,
- * and the Windows folder is the one that WINDIR names.
+ * Lib "kernel32" and Lib "shlwapi.dll". Only the functions that the program calls, with
+ * welmelio_module's signatures, working on this machine's files: a backslash in a path is a
+ * folder separator, and the Windows folder is the one that WINDIR names.
  */
 #include <spawn.h>
 #include <stdlib.h>
 #include <string.h>
 #include <sys/wait.h>
-#include <time.h>
 #include <unistd.h>
 
 #define WAIT_OBJECT_0 0
-#define WAIT_TIMEOUT 0x102
 #define WAIT_FAILED 0xFFFFFFFF
-#define INFINITE 0xFFFFFFFF
 #define STILL_ACTIVE 259
 
 typedef struct {
@@ -108,20 +105,12 @@ int CreateProcessA(const char *lpApplicationName, const char *lpCommandLine, int
 
 unsigned int WaitForSingleObject(int hHandle, unsigned int dwMilliseconds)
 {
-    struct timespec pause = {0, 1000000};
-    unsigned int waited;
+    /* A process is waited for only with INFINITE: until it ends. */
     int i = slot_of(hHandle);
 
     if (i < 0)
         return WAIT_FAILED;
-    if (dwMilliseconds == INFINITE)
-        return reap(i, 1) ? WAIT_OBJECT_0 : WAIT_FAILED;
-    for (waited = 0; !reap(i, 0); waited++) {
-        if (waited >= dwMilliseconds)
-            return WAIT_TIMEOUT;
-        nanosleep(&pause, NULL);
-    }
-    return WAIT_OBJECT_0;
+    return reap(i, 1) ? WAIT_OBJECT_0 : WAIT_FAILED;
 }
 
 int GetExitCodeProcess(int hProcess, int *lpExitCode)
@@ -169,9 +158,4 @@ int PathFileExistsA(const char *pszPath)
 
     free(path);
     return found;
-}
-
-void Sleep(unsigned int dwMilliseconds)
-{
-    usleep(dwMilliseconds * 1000);
 }
