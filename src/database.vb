@@ -85,7 +85,7 @@ Friend Module database
 
             ' Reads the SQLPath value under the SQLEXPRESS instance's Setup key. Returns Nothing
             ' when no key is found, and callers append "\Data\" to the result.
-            sMiscKey = String.Format("SOFTWARE\Microsoft\Microsoft SQL Server\{0}\Setup", "SQLEXPRESS")
+            sMiscKey = String.Format("SOFTWARE\Microsoft\Microsoft SQL Server\{0}\Setup", torvovan.general.MSDEINSTANCENAME)
             sMDFPath = GetRegValue(Microsoft.Win32.Registry.LocalMachine, sMiscKey, SQL_DATA_ROOT)
             If sMDFPath Is Nothing Then
                 If MessageBox.Show("MSDE not found. Do you want to try to connect to a SQLEXPRESS Database ?", "Database engine connection.", MessageBoxButtons.YesNo) = DialogResult.Yes Then bIsMSDE = True
@@ -317,7 +317,7 @@ Friend Module database
         Dim Path As String = database.GetSqlDataDirectory
 
         Dim sPPPath As String = Path & "\Data\"
-        Dim sDBFiles() As String = New String() {sPPPath, String.Format(DB_MAIN_FILE_NAME, torvovan.general.iInstance.ToString), String.Format(DB_LOG_FILE_NAME, torvovan.general.iInstance.ToString), String.Format("CASHTRACKERTITHEACCOUNTS", torvovan.general.iInstance.ToString)}
+        Dim sDBFiles() As String = New String() {sPPPath, String.Format(DB_MAIN_FILE_NAME, torvovan.general.iInstance.ToString), String.Format(DB_LOG_FILE_NAME, torvovan.general.iInstance.ToString), String.Format(torvovan.general.APPDB, torvovan.general.iInstance.ToString)}
 
 
         sConnectionString = BuildConnectionString(torvovan.general.sInstanceName, MASTERDB, String.Empty, SecurityMode.smWindowsIntegrated)
@@ -331,7 +331,7 @@ Friend Module database
         Dim Path As String = database.GetSqlDataDirectory
 
         Dim sPPPath As String = Path & "\Data\"
-        Dim sDBFiles() As String = New String() {sPPPath, String.Format(DB_MAIN_FILE_NAME, torvovan.general.iInstance.ToString), String.Format(DB_LOG_FILE_NAME, torvovan.general.iInstance.ToString), String.Format("CASHTRACKERTITHEACCOUNTS", torvovan.general.iInstance.ToString)}
+        Dim sDBFiles() As String = New String() {sPPPath, String.Format(DB_MAIN_FILE_NAME, torvovan.general.iInstance.ToString), String.Format(DB_LOG_FILE_NAME, torvovan.general.iInstance.ToString), String.Format(torvovan.general.APPDB, torvovan.general.iInstance.ToString)}
         ' DB_BASE_INSTALL has no placeholders, so the array leaves the text unchanged and the
         ' server picks the file locations.
         sSQLText = String.Format(DB_BASE_INSTALL, sDBFiles)
@@ -346,8 +346,8 @@ Friend Module database
         Dim sSQString As String, sTemp As String, sConnString As String
         ' End stops the whole application when the script file is missing, not just this routine.
         If Not System.IO.File.Exists(sFile) Then End
-        ' The literal holds no {0}, so the instance number never changes the database name.
-        sConnString = BuildConnectionString(torvovan.general.sInstanceName, "CASHTRACKERTITHEACCOUNTS".Replace("{0}", torvovan.general.iInstance.ToString), String.Empty, SecurityMode.smWindowsIntegrated)
+        ' APPDB holds no {0}, so the instance number never changes the database name.
+        sConnString = BuildConnectionString(torvovan.general.sInstanceName, torvovan.general.APPDB.Replace("{0}", torvovan.general.iInstance.ToString), String.Empty, SecurityMode.smWindowsIntegrated)
 
         ' Using closes the file also when a batch fails and ExecuteSQL throws.
         Using SR As System.IO.StreamReader = System.IO.File.OpenText(sFile)
@@ -470,7 +470,7 @@ Friend Module database
             End If
         Next
 
-        torvovan.general.mstrDataBaseName = "CASHTRACKERTITHEACCOUNTS".Replace("{0}", torvovan.general.iInstance.ToString)
+        torvovan.general.mstrDataBaseName = torvovan.general.APPDB.Replace("{0}", torvovan.general.iInstance.ToString)
 
         Return bReturnStatus
     End Function
