@@ -103,7 +103,7 @@ Friend Module database
                         sMDFPath = GetRegValue(Microsoft.Win32.Registry.LocalMachine, sMiscKey, "MSSQLSERVER")
                         If sMDFPath Is Nothing Then
                         Else
-                            sMiscKey = "SOFTWARE\Microsoft\Microsoft SQL Server\" & sMDFPath.ToString & "\Setup"
+                            sMiscKey = "SOFTWARE\Microsoft\Microsoft SQL Server\" & sMDFPath & "\Setup"
                             sMDFPath = GetRegValue(Microsoft.Win32.Registry.LocalMachine, sMiscKey, SQL_DATA_ROOT)
                         End If
                     Else
@@ -342,7 +342,7 @@ Friend Module database
     End Sub
 
     Public Sub CreatePipDBTables()
-        Dim sFile As String = Application.StartupPath.ToString & "\Support\sqlserver\debug\RELEASE\LOG\menu.sql"
+        Dim sFile As String = Application.StartupPath & "\Support\sqlserver\debug\RELEASE\LOG\menu.sql"
         Dim sSQString As String, sTemp As String, sConnString As String
         ' End stops the whole application when the script file is missing, not just this routine.
         If Not System.IO.File.Exists(sFile) Then End
@@ -450,7 +450,7 @@ Friend Module database
         End If
         Try
             myOleBDConnexion = New OleDbConnection
-            myOleBDConnexion.ConnectionString = sConnectionString.ToString
+            myOleBDConnexion.ConnectionString = sConnectionString
             myOleBDConnexion.Open()
             ocmMyOleDBCommand = New OleDbCommand
             ocmMyOleDBCommand.Connection = myOleBDConnexion
@@ -462,9 +462,9 @@ Friend Module database
         'Get values
         sDBInfos = sConnectionString.Split(";".ToCharArray())
         For i = 0 To sDBInfos.GetLength(0) - 1
-            If sDBInfos(i).ToString.Length > "Data Source=".Length Then
-                If sDBInfos(i).ToString.Substring(0, "Data Source=".Length).Equals("Data Source=") Then
-                    torvovan.general.mstrDBServerName = sDBInfos(i).ToString.Substring("Data Source=".Length)
+            If sDBInfos(i).Length > "Data Source=".Length Then
+                If sDBInfos(i).Substring(0, "Data Source=".Length).Equals("Data Source=") Then
+                    torvovan.general.mstrDBServerName = sDBInfos(i).Substring("Data Source=".Length)
                     Exit For
                 End If
             End If
@@ -486,7 +486,7 @@ Friend Module database
             myOleBDConnexion.Close()
             myOleBDConnexion = Nothing
         Catch ex As Exception
-            MessageBox.Show(ex.Message.ToString)
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
